@@ -445,7 +445,6 @@ Partial Class MainForm
         '
         Me.dgAdvanceTable.AllowUserToResizeRows = False
         Me.dgAdvanceTable.AutoGenerateColumns = False
-        Me.dgAdvanceTable.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.DisplayedCells
         Me.dgAdvanceTable.BackgroundColor = System.Drawing.SystemColors.Window
         Me.dgAdvanceTable.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.dgAdvanceTable.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
@@ -453,6 +452,7 @@ Partial Class MainForm
         Me.dgAdvanceTable.ContextMenuStrip = Me.contextMenuStripTable
         Me.dgAdvanceTable.DataMember = "Advance"
         Me.dgAdvanceTable.DataSource = Me.dsIgnition
+        Me.dgAdvanceTable.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.DisplayedCells
         resources.ApplyResources(Me.dgAdvanceTable, "dgAdvanceTable")
         Me.dgAdvanceTable.Name = "dgAdvanceTable"
         Me.dgAdvanceTable.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing

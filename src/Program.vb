@@ -9,7 +9,7 @@ NotInheritable Class Program
     ''' Der Haupteinstiegspunkt der Anwendung.
     ''' </summary>
     <STAThread(), System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, Flags:=System.Security.Permissions.SecurityPermissionFlag.ControlAppDomain)>
-    Private Shared Sub Main()
+    Shared Sub Main()
         ' Add the event handler for handling UI thread exceptions to the event.
         AddHandler Application.ThreadException, AddressOf Form_UIThreadException
 
