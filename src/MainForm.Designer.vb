@@ -462,6 +462,7 @@ Partial Class MainForm
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dgAdvanceTable.RowsDefaultCellStyle = DataGridViewCellStyle4
         AddHandler Me.dgAdvanceTable.CellEndEdit, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OnEndEdit)
+        AddHandler Me.dgAdvanceTable.CellValidating, New System.Windows.Forms.DataGridViewCellValidatingEventHandler(AddressOf Me.OnCellValidating)
         AddHandler Me.dgAdvanceTable.RowsAdded, New System.Windows.Forms.DataGridViewRowsAddedEventHandler(AddressOf Me.dgAdvanceTable_RowsAdded)
         AddHandler Me.dgAdvanceTable.RowsRemoved, New System.Windows.Forms.DataGridViewRowsRemovedEventHandler(AddressOf Me.dgAdvanceTable_RowsRemoved)
         '
