@@ -443,6 +443,7 @@ Partial Class MainForm
         '
         'dgAdvanceTable
         '
+        Me.dgAdvanceTable.AllowUserToAddRows = False
         Me.dgAdvanceTable.AllowUserToResizeRows = False
         Me.dgAdvanceTable.AutoGenerateColumns = False
         Me.dgAdvanceTable.BackgroundColor = System.Drawing.SystemColors.Window

@@ -868,19 +868,20 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Moves to the grid's new-row placeholder, scrolls it into view and starts editing its RPM
-    ''' cell. Committing that row adds a data row through the binding.
+    ''' Adds a new row through the binding, scrolls it into view and starts editing its RPM cell.
+    ''' Committing that row adds a data row to the table.
     ''' </summary>
     Private Sub insertToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-        dgAdvanceTable.CurrentCell = dgAdvanceTable.Rows(dgAdvanceTable.NewRowIndex).Cells(0)
+        BindingContext(dsIgnition, "Advance").AddNew()
+        dgAdvanceTable.CurrentCell = dgAdvanceTable.Rows(BindingContext(dsIgnition, "Advance").Position).Cells(0)
         dgAdvanceTable.FirstDisplayedCell = dgAdvanceTable.CurrentCell
         dgAdvanceTable.BeginEdit(False)
     End Sub
 
     Private Sub toolStripMenuItemDelete_Click(ByVal sender As Object, ByVal e As EventArgs)
-        ' The grid is bound to the table, so removing a grid row deletes the matching data row.
+        ' Each selected grid row's data row is removed from the table, and the grid follows it.
         For Each row As DataGridViewRow In Me.dgAdvanceTable.SelectedRows
-            dgAdvanceTable.Rows.Remove(row)
+            dsIgnition.Tables("Advance").Rows.Remove(DirectCast(row.DataBoundItem, DataRowView).Row)
         Next
     End Sub
 
