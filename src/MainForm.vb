@@ -872,8 +872,9 @@ Public Class MainForm
     ''' Committing that row adds a data row to the table.
     ''' </summary>
     Private Sub insertToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-        BindingContext(dsIgnition, "Advance").AddNew()
-        dgAdvanceTable.CurrentCell = dgAdvanceTable.Rows(BindingContext(dsIgnition, "Advance").Position).Cells(0)
+        Dim advance As BindingManagerBase = BindingContext(dsIgnition, "Advance")
+        advance.AddNew()
+        dgAdvanceTable.CurrentCell = dgAdvanceTable.Rows(advance.Position).Cells(0)
         dgAdvanceTable.FirstDisplayedCell = dgAdvanceTable.CurrentCell
         dgAdvanceTable.BeginEdit(False)
     End Sub
