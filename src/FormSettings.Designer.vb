@@ -185,7 +185,7 @@ Partial Class FormSettings
         Me.tbPickup.Name = "tbPickup"
         Me.tbPickup.TickFrequency = 15
         Me.tbPickup.TickStyle = System.Windows.Forms.TickStyle.TopLeft
-        Me.tbPickup.Value = 5
+        Me.tbPickup.Value = 40
         AddHandler Me.tbPickup.ValueChanged, AddressOf Me.CDISettingValueChanged
         '
         'button_Pickup_Get

@@ -123,6 +123,7 @@ Public Class ControllerTests
         Assert.True(WaitFor(Function() getPickup.Enabled AndAlso Not warning.Visible, 4))
 
         Dim pickup As NumericUpDown = Find(Of NumericUpDown)(settings, "udPickup")
+        Assert.Equal(CInt(pickup.Value), Find(Of TrackBar)(settings, "tbPickup").Value)
         pickup.Value = 12
         getPickup.PerformClick()
         Assert.True(WaitFor(Function() pickup.Value = 40))
