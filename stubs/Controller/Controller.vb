@@ -72,7 +72,7 @@ Module Program
     ''' <summary>
     ''' Reads 7-byte requests until end of input. A frame starts at a 0x55; one with a wrong
     ''' checksum or end byte is reported, and the search for a start byte goes on after its first
-    ''' byte.
+    ''' byte, as the next byte is added.
     ''' </summary>
     Private Sub ReadRequests(ByVal input As Stream)
         Dim frame As New List(Of Byte)
@@ -92,9 +92,6 @@ Module Program
                     Else
                         Log("<- " & Hex(request) & " bad checksum or end byte, dropped")
                         frame.RemoveAt(0)
-                        While frame.Count > 0 AndAlso frame(0) <> &H55
-                            frame.RemoveAt(0)
-                        End While
                     End If
                 End If
             Next
