@@ -300,9 +300,10 @@ Public Class MainForm
         LogStatus(Common.localize("strTableLoaded"), Color.Black)
       End If
 
-      ' Sorting the grid by RPM keeps the grid row order equal to the curve's point order, which
+      ' Sorting the rows by RPM keeps the grid row order equal to the curve's point order, which
       ' zgCurve_PointEditEvent relies on.
-      dgAdvanceTable.Sort(dgAdvanceTable.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+      SortAdvanceTable()
+      DrawCurve(zgCurve)
       '    refuse new rows when the table is full
       AddHandler dsIgnition.Tables("Advance").RowChanging, AddressOf OnTableRowChanging
 
@@ -767,6 +768,28 @@ Public Class MainForm
     Private Sub Table_RowChanged(ByVal sender As Object, _
       ByVal e As DataRowChangeEventArgs)
         DrawCurve(zgCurve)
+        BeginInvoke(New MethodInvoker(AddressOf SortAdvanceTable))
+    End Sub
+
+    ''' <summary>
+    ''' Puts the table's rows in ascending RPM order. Mono's DataGridView rebuilds its rows whenever a
+    ''' sorted view moves one, which breaks the edit or row change in progress, so the view stays
+    ''' unsorted and Table_RowChanged queues this to run after the grid is done. A new row committed
+    ''' through the binding leaves Mono's grid one row too many; a refresh rebuilds it from the view.
+    ''' </summary>
+    Private Sub SortAdvanceTable()
+        Dim table As DataTable = dsIgnition.Tables("Advance")
+        Dim rows() As DataRow = table.Select("", "RPM ASC")
+        If Not rows.SequenceEqual(table.Rows.Cast(Of DataRow)()) Then
+            For Each row As DataRow In rows
+                Dim values() As Object = row.ItemArray
+                table.Rows.Remove(row)
+                table.Rows.Add(values)
+            Next
+        End If
+        Dim advance As CurrencyManager = DirectCast(BindingContext(dsIgnition, "Advance"), CurrencyManager)
+        If dgAdvanceTable.Rows.Count <> advance.Count Then advance.Refresh()
+        dgAdvanceTable.AutoResizeColumns()
     End Sub
 
     ''' <summary>

@@ -52,9 +52,21 @@ Public Class MainFormTests
             grid.NotifyCurrentCellDirty(True)
             Assert.True(grid.EndEdit())
             grid.CurrentRow.Cells(2).Value = 20
-            form.BindingContext(grid.DataSource, grid.DataMember).EndCurrentEdit()
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            Pump(100)
+            Assert.Equal(Table(form).Rows.Count, grid.Rows.Count)
             Assert.Equal(15000, CInt(Table(form).Select("RPM=4000")(0)("Laptime")))
             Assert.Equal({2000.0, 4000.0, 6000.0}, Enumerable.Range(0, 3).Select(Function(i) CurvePoints(form)(i).X).ToArray())
+
+            ' An RPM entry that moves its row down sets that row's Laptime, and the grid follows.
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            grid.BeginEdit(False)
+            grid.EditingControl.Text = "5000"
+            grid.NotifyCurrentCellDirty(True)
+            Assert.True(grid.EndEdit())
+            Pump(100)
+            Assert.Equal(12000, CInt(Table(form).Select("RPM=5000")(0)("Laptime")))
+            Assert.Equal({4000, 5000, 6000}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells(0).Value)).ToArray())
 
             grid.ClearSelection()
             grid.Rows(0).Selected = True
@@ -76,11 +88,11 @@ Public Class MainFormTests
             Dim spot As PointF = pane.GeneralTransform(4000, 25, CoordType.AxisXYScale)
             RightClick(graph, Point.Round(spot))
             ClickMenuItem(graph.ContextMenuStrip, "Insert point here")
+            Pump(100)
             Assert.Equal(3, Table(form).Rows.Count)
             Dim added As DataRow = Table(form).Select("RPM>2000 AND RPM<6000")(0)
             Assert.Equal(60000000 \ CInt(added("RPM")), CInt(added("Laptime")))
 
-            Pump(100)
             Dim existing As PointF = pane.GeneralTransform(CInt(added("RPM")), CInt(added("Angle")), CoordType.AxisXYScale)
             RightClick(graph, Point.Round(existing))
             ClickMenuItem(graph.ContextMenuStrip, "Remove this point")
