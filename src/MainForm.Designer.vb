@@ -472,6 +472,7 @@ Partial Class MainForm
         Me.rPMDataGridViewTextBoxColumn.DataPropertyName = "RPM"
         resources.ApplyResources(Me.rPMDataGridViewTextBoxColumn, "rPMDataGridViewTextBoxColumn")
         Me.rPMDataGridViewTextBoxColumn.Name = "rPMDataGridViewTextBoxColumn"
+        Me.rPMDataGridViewTextBoxColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'laptimeDataGridViewTextBoxColumn
         '
@@ -479,6 +480,7 @@ Partial Class MainForm
         Me.laptimeDataGridViewTextBoxColumn.DataPropertyName = "Laptime"
         resources.ApplyResources(Me.laptimeDataGridViewTextBoxColumn, "laptimeDataGridViewTextBoxColumn")
         Me.laptimeDataGridViewTextBoxColumn.Name = "laptimeDataGridViewTextBoxColumn"
+        Me.laptimeDataGridViewTextBoxColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'angleDataGridViewTextBoxColumn
         '
@@ -486,6 +488,7 @@ Partial Class MainForm
         Me.angleDataGridViewTextBoxColumn.DataPropertyName = "Angle"
         resources.ApplyResources(Me.angleDataGridViewTextBoxColumn, "angleDataGridViewTextBoxColumn")
         Me.angleDataGridViewTextBoxColumn.Name = "angleDataGridViewTextBoxColumn"
+        Me.angleDataGridViewTextBoxColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'tmrProgramModeCheck
         '
