@@ -148,6 +148,8 @@ Public Partial Class FormSettings
                 rtbTableLog.SelectionStart = 0
                 rtbTableLog.SelectionLength = outputString.Length
                 rtbTableLog.SelectionColor = textColor
+                ' Mono's RichTextBox does not redraw the lines that the insert pushed down.
+                rtbTableLog.Invalidate()
             End If
         End If
         ' Cleared after every call, whether or not anything was written, so muting never lasts
