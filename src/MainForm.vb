@@ -655,7 +655,6 @@ Public Class MainForm
     Private Sub bClear_Click(ByVal sender As Object, ByVal e As EventArgs)
         dsIgnition.Tables("Advance").Clear()
         DrawCurve(zgCurve)
-        dgAdvanceTable.Sort(dgAdvanceTable.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
         LogStatus(Common.localize("strTableCleared"), Color.Green)
     End Sub
 
