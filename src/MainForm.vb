@@ -917,6 +917,21 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
+    ''' Escape in the grid on an inserted row that is not committed, refused or not, drops the row,
+    ''' as the grid does for its own new row. Mono's grid leaves it, and after it cancels a cell edit
+    ''' its keys go nowhere, so the form takes the key before the grid does.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        Dim advance As BindingManagerBase = BindingContext(dsIgnition, "Advance")
+        If keyData = Keys.Escape AndAlso dgAdvanceTable.ContainsFocus AndAlso advance.Count > 0 AndAlso DirectCast(advance.Current, DataRowView).IsNew Then
+            dgAdvanceTable.CancelEdit()
+            advance.CancelCurrentEdit()
+            Return True
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
+    ''' <summary>
     ''' Extends ZedGraph's own context menu. A right-click on the background offers to insert a
     ''' point at the clicked data position. A right-click near a curve point offers to remove it.
     ''' Coordinates are truncated with Fix, so 2999.8 becomes 2999.

@@ -138,6 +138,18 @@ Public Class MainFormTests
             Assert.Equal(33, Table(form).Rows.Count)
             Assert.Equal("Table full", StatusLabel(form, "logToolStripStatusLabel").Text)
             Assert.Equal(Color.Red, StatusLabel(form, "logToolStripStatusLabel").ForeColor)
+
+            ' A refused inserted row is dropped by Escape, and the grid can move on.
+            grid.ContextMenuStrip.Items("insertToolStripMenuItem").PerformClick()
+            grid.EditingControl.Text = "5000"
+            grid.NotifyCurrentCellDirty(True)
+            Assert.True(grid.EndEdit())
+            Assert.ThrowsAny(Of Exception)(Sub() grid.CurrentCell = grid.Rows(0).Cells(0))
+            grid.PreProcessMessage(Message.Create(grid.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+            Pump(100)
+            Assert.Equal(33, grid.Rows.Count)
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            Assert.Equal(0, grid.CurrentRow.Index)
         Finally
             form.Close()
         End Try
