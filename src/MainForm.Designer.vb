@@ -472,6 +472,7 @@ Partial Class MainForm
         Me.rPMDataGridViewTextBoxColumn.DataPropertyName = "RPM"
         resources.ApplyResources(Me.rPMDataGridViewTextBoxColumn, "rPMDataGridViewTextBoxColumn")
         Me.rPMDataGridViewTextBoxColumn.Name = "rPMDataGridViewTextBoxColumn"
+        Me.rPMDataGridViewTextBoxColumn.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.AllCells
         Me.rPMDataGridViewTextBoxColumn.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'laptimeDataGridViewTextBoxColumn
