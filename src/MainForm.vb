@@ -13,7 +13,7 @@ Public Class MainForm
   Private Const ModuleName As String = "COM Port Monitor"
   ''' <summary>
   ''' Upper bound that OnTableRowChanging checks against the row count of the Advance table before
-  ''' letting a row change through.
+  ''' letting a row be added.
   ''' </summary>
   Private Const maxTableSize As Integer = 32
 
@@ -452,12 +452,12 @@ Public Class MainForm
 
     ''' <summary>
     ''' Attached to RowChanging, so it fires before a row is added or changed. Throwing here aborts
-    ''' that pending change. While the table holds more than maxTableSize rows, every add or edit is
-    ''' rejected with the localized message.
+    ''' that pending change. Once the table holds maxTableSize rows, a further row is rejected with
+    ''' the localized message; edits of the rows it holds go through.
     ''' </summary>
     Private Sub OnTableRowChanging(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
 
-    If e.Row.Table.Rows.Count > maxTableSize Then
+    If e.Action = DataRowAction.Add AndAlso e.Row.Table.Rows.Count >= maxTableSize Then
       LogStatus(Common.localize("strTableFull"), Color.Red)
       Throw New Exception(Common.localize("strTableFull"))
     End If

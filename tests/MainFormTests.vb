@@ -131,13 +131,15 @@ Public Class MainFormTests
             Next
             Assert.Equal(10, CInt(Table(form).Rows(0)("Angle")))
 
-            For rpm As Integer = 1 To 31
+            For rpm As Integer = 1 To 30
                 Table(form).Rows.Add(10000 + rpm * 100, 60000000 \ (10000 + rpm * 100), rpm)
             Next
             Assert.ThrowsAny(Of Exception)(Sub() Table(form).Rows.Add(9999, 6000, 9))
-            Assert.Equal(33, Table(form).Rows.Count)
+            Assert.Equal(32, Table(form).Rows.Count)
             Assert.Equal("Table full", StatusLabel(form, "logToolStripStatusLabel").Text)
             Assert.Equal(Color.Red, StatusLabel(form, "logToolStripStatusLabel").ForeColor)
+            ' The rows of a full table can still be edited.
+            Table(form).Rows(0)("Angle") = 12
 
             ' A refused inserted row is dropped by Escape, and the grid can move on.
             grid.ContextMenuStrip.Items("insertToolStripMenuItem").PerformClick()
@@ -147,7 +149,7 @@ Public Class MainFormTests
             Assert.ThrowsAny(Of Exception)(Sub() grid.CurrentCell = grid.Rows(0).Cells(0))
             grid.PreProcessMessage(Message.Create(grid.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
             Pump(100)
-            Assert.Equal(33, grid.Rows.Count)
+            Assert.Equal(32, grid.Rows.Count)
             grid.CurrentCell = grid.Rows(0).Cells(0)
             Assert.Equal(0, grid.CurrentRow.Index)
         Finally
