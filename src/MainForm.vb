@@ -795,7 +795,7 @@ Public Class MainForm
     ''' Called as a point is dragged on the graph. Point index iPt is used as the grid row index,
     ''' which only holds while the grid is sorted by ascending RPM like the curve. The row is looked
     ''' up by the grid's RPM value and gets the dragged position rounded to integers. For example,
-    ''' (3012.6, 14.4) becomes RPM 3013 and Angle 14. Laptime is not recalculated here.
+    ''' (3012.6, 14.4) becomes RPM 3013 and Angle 14, and Laptime becomes 60000000\3013 = 19913.
     ''' </summary>
     Private Function zgCurve_PointEditEvent(ByVal sender As ZedGraphControl, ByVal pane As GraphPane, ByVal curve As CurveItem, ByVal iPt As Integer) As String
 
@@ -805,6 +805,7 @@ Public Class MainForm
 
         If (aRows.Length = 1) Then
             aRows(0)("RPM") = Convert.ToInt32(Math.Abs(p.X))
+            aRows(0)("Laptime") = 60000000 \ CInt(aRows(0)("RPM"))
             aRows(0)("Angle") = Convert.ToInt32(Math.Abs(p.Y))
         End If
 

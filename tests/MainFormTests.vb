@@ -110,6 +110,7 @@ Public Class MainFormTests
             CallPrivate(graph, GetType(Control), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(target.X), CInt(target.Y), 0))
             Dim moved As DataRow = Table(form).Select("RPM>3000")(0)
             Assert.InRange(CInt(moved("RPM")), 4900, 5100)
+            Assert.Equal(60000000 \ CInt(moved("RPM")), CInt(moved("Laptime")))
             Assert.InRange(CInt(moved("Angle")), 19, 21)
         Finally
             form.Close()
