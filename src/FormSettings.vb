@@ -89,10 +89,12 @@ Public Partial Class FormSettings
                         End If
                     Case 36     '0x24
                         If formText(1) = 0 Then
-                            ' A third byte of 0 selects CDI mode; the dwell ranges are then
-                            ' reapplied for whichever mode button is checked.
+                            ' A third byte of 0 selects CDI mode, any other TCI mode; the dwell
+                            ' ranges are then reapplied for whichever mode button is checked.
                             If formText(2) = 0 Then
                                 rbCdiMode.Checked = True
+                            Else
+                                rbTciMode.Checked = True
                             End If
                             ' Marks the device as answering in programming mode; the next timer
                             ' tick reads this to enable the controls.

@@ -154,6 +154,11 @@ Public Class ControllerTests
         getPickup.PerformClick()
         Pump(300)
         Assert.Equal(lines, log.Lines.Length)
+
+        ' A controller that comes back in TCI mode, its default, turns the window to TCI.
+        Controller.Start(False)
+        DirectCast(StatusLabel(form, "comPortStripDropDownButton"), ToolStripDropDownButton).DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "/dev/ttyUSB0").PerformClick()
+        Assert.True(WaitFor(Function() Find(Of RadioButton)(settings, "rbTciMode").Checked AndAlso dwell.Maximum = 8160, 4))
     End Sub
 
     <Fact>
