@@ -78,11 +78,15 @@ Partial Public Class IgnitionDial
         ' Draw center
         g.FillEllipse(Brushes.Black, -10, -10, 20, 20)
 
-        ' In Rotating style the whole tick ring turns by the same 180 - angle formula the needle
-        ' uses. The first big tick therefore lands where the needle points when Angle equals
-        ' Pickup.
+        ' In Rotating style the whole tick ring turns by the same formula the needle uses, 180 -
+        ' angle or 180 + angle by CrankCW. The first big tick therefore lands where the needle
+        ' points when Angle equals Pickup.
         If styleBackground = BackgroundStyle.Rotating Then
-            g.RotateTransform(180 - m_pickup)
+            If m_crankCW Then
+                g.RotateTransform(180 - m_pickup)
+            Else
+                g.RotateTransform(180 + m_pickup)
+            End If
         End If
 
         ' Draw ticks
@@ -181,11 +185,11 @@ Partial Public Class IgnitionDial
         For i As Double = 0 To 359.9 Step 15
             If m_crankCW Then
                 ' Converts to a screen angle with y pointing down. In Rotating style with Pickup
-                ' 40, label 0 goes to 230 degrees in both directions, the same spot as the first
-                ' tick of the rotated ring.
+                ' 40, label 0 goes to 230 degrees, or to 310 with CrankCW off, the same spot as the
+                ' first tick of the rotated ring and the needle at Angle 40.
                 angle = ((270 - i - adjustAngle) * PI) / 180
             Else
-                angle = ((i - 90 - adjustAngle) * PI) / 180
+                angle = ((i - 90 + adjustAngle) * PI) / 180
             End If
 
             Dim txt As String = Convert.ToString(i)
