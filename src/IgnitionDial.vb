@@ -165,8 +165,8 @@ Partial Public Class IgnitionDial
 
         'make the coordinate system rotate sooner to make sure the ranges doesn't overlap
         Dim adjustAngle As Integer = 0
-        ' The font scales with the width, for example 200 \ 35 = 5 points.
-        Dim numberFont As Font = New Font(Me.Font.FontFamily, Me.Width \ 35)
+        ' The font scales with the width, for example 200 \ 35 = 5 points, and is at least 1 point.
+        Dim numberFont As Font = New Font(Me.Font.FontFamily, Max(1, Me.Width \ 35))
         ' A radius of 0.44 * Width places the numbers just outside the dial radius of 0.375 *
         ' Width.
         Dim DiameterContext As Single = 0.44F * Me.Width

@@ -89,7 +89,7 @@ Partial Public Class SpeedDial
     ''' Writes the thousands, 0 to 20, just outside the dial beside the big ticks.
     ''' </summary>
     Private Sub DrawNumbers(ByVal g As Graphics)
-        Dim numberFont As Font = New Font(Me.Font.FontFamily, Me.Width \ 35)
+        Dim numberFont As Font = New Font(Me.Font.FontFamily, Max(1, Me.Width \ 35))
         Dim DiameterContext As Single = 0.44F * Me.Width
         Dim angle As Double
 
