@@ -59,6 +59,8 @@ Partial Public Class IgnitionDial
         captionX + 1, captionY + 1)
         g.DrawString(m_caption, captionFont, Brushes.Black, _
             captionX, captionY)
+        labelFont.Dispose()
+        captionFont.Dispose()
 
     End Sub
     Private Sub DrawBackground(ByVal g As Graphics)
@@ -68,7 +70,7 @@ Partial Public Class IgnitionDial
         g.ResetTransform()
 
         ' Draw background
-        g.DrawEllipse(New Pen(Color.Black), _
+        g.DrawEllipse(Pens.Black, _
             (Me.Width - Diameter) / 2, (Me.Height - Diameter) / 2, _
             Diameter, Diameter)
 
@@ -202,6 +204,7 @@ Partial Public Class IgnitionDial
             g.DrawString(txt, numberFont, Brushes.Gray, CSng(x), CSng(y))
 
         Next
+        numberFont.Dispose()
     End Sub
     ''' <summary>
     ''' Rotation 180 points the needle straight up for angle 0. When CrankCW is true, larger angles

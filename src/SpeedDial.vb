@@ -55,6 +55,8 @@ Partial Public Class SpeedDial
 
         g.DrawString(m_caption, captionFont, Brushes.DarkGray, captionX + 1, captionY + 1)
         g.DrawString(m_caption, captionFont, Brushes.Black, captionX, captionY)
+        labelFont.Dispose()
+        captionFont.Dispose()
     End Sub
 
     Private Sub DrawBackground(ByVal g As Graphics)
@@ -65,11 +67,17 @@ Partial Public Class SpeedDial
         ' The dial is rimmed with DialColor and filled with a light tint of it.
         Dim left As Single = (Me.Width - Diameter) / 2
         Dim top As Single = (Me.Height - Diameter) / 2
-        g.FillEllipse(New SolidBrush(Color.FromArgb(24, backgroundColor)), left, top, Diameter, Diameter)
-        g.DrawEllipse(New Pen(backgroundColor, 3), left, top, Diameter, Diameter)
+        Dim tint As New SolidBrush(Color.FromArgb(24, backgroundColor))
+        Dim rim As New Pen(backgroundColor, 3)
+        Dim center As New SolidBrush(backgroundColor)
+        g.FillEllipse(tint, left, top, Diameter, Diameter)
+        g.DrawEllipse(rim, left, top, Diameter, Diameter)
 
         g.TranslateTransform(Me.Width \ 2, Me.Height \ 2)
-        g.FillEllipse(New SolidBrush(backgroundColor), -10, -10, 20, 20)
+        g.FillEllipse(center, -10, -10, 20, 20)
+        tint.Dispose()
+        rim.Dispose()
+        center.Dispose()
 
         ' One tick every 500 rpm; a big one every 2000 next to its number, a medium one every 1000.
         g.RotateTransform(SpeedToRotation(0))
@@ -107,6 +115,7 @@ Partial Public Class SpeedDial
             g.DrawString(txt, numberFont, Brushes.DarkGray, x + 1, y + 1)
             g.DrawString(txt, numberFont, Brushes.Black, x, y)
         Next
+        numberFont.Dispose()
     End Sub
 
     Private Sub DrawNeedle(ByVal g As Graphics)
