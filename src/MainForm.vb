@@ -974,6 +974,7 @@ Public Class MainForm
                         End If
                     End If
                 End If
+        gr.Dispose()
     End Sub
 
     ''' <summary>
