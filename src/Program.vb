@@ -52,7 +52,7 @@ NotInheritable Class Program
             Try
                 MessageBox.Show(t.Exception.Message,
                 "Fatal Windows Forms Error. Exiting.",
-                MessageBoxButtons.AbortRetryIgnore,
+                MessageBoxButtons.OK,
                 MessageBoxIcon.Error)
             Finally
                 Application.[Exit]()
