@@ -93,9 +93,10 @@ Partial Public Class FormAngle
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub OnClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        ' Cancelling keeps the dial and its values alive for later updates. When the window is
-        ' maximized or minimized, RestoreBounds is saved so the stored bounds are the normal ones.
-        e.Cancel = True
+        ' Cancelling a user's close keeps the dial and its values alive for later updates; a close
+        ' for the program's exit or a shutdown goes through. When the window is maximized or
+        ' minimized, RestoreBounds is saved so the stored bounds are the normal ones.
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         If Me.WindowState = FormWindowState.Normal Then
             Properties.Settings.Default.LocationAngle = Me.Location
             Properties.Settings.Default.SizeAngle = Me.Size

@@ -65,9 +65,10 @@ Partial Public Class FormMonitor
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub OnClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        ' Cancelling keeps the form object and its curve buffers alive, so GraphData can keep
-        ' feeding it. The bounds are only copied into the settings object here.
-        e.Cancel = True
+        ' Cancelling a user's close keeps the form object and its curve buffers alive, so GraphData
+        ' can keep feeding it; a close for the program's exit or a shutdown goes through. The bounds
+        ' are only copied into the settings object here.
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         ' When the window is maximized or minimized, Location and Size describe that state (a
         ' minimized window sits near -32000,-32000). RestoreBounds is stored instead, so the
         ' window reopens at its normal size and place.

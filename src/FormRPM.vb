@@ -40,9 +40,10 @@ Partial Public Class FormRPM
     ''' <param name="sender"></param>
     ''' <param name="e">System.Windows.Forms.FormClosingEventArgs</param>
     Private Sub OnClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        ' Cancelling keeps the dial alive. RestoreBounds is stored under the RPM settings when the
-        ' window is maximized or minimized, so it reopens at its normal bounds.
-        e.Cancel = True
+        ' Cancelling a user's close keeps the dial alive; a close for the program's exit or a
+        ' shutdown goes through. RestoreBounds is stored under the RPM settings when the window is
+        ' maximized or minimized, so it reopens at its normal bounds.
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         If Me.WindowState = FormWindowState.Normal Then
             Properties.Settings.Default.LocationRPM = Me.Location
             Properties.Settings.Default.SizeRPM = Me.Size

@@ -176,13 +176,13 @@ Public Partial Class FormSettings
         End If
     End Sub
     ''' <summary>
-    ''' Closing is cancelled and the window only hidden, so the same instance and its state are
-    ''' reused; RestoreBounds is stored when the window is minimized or maximized, so the saved size
-    ''' is always the normal one.
+    ''' A user's close is cancelled and the window only hidden, so the same instance and its state
+    ''' are reused; a close for the program's exit or a shutdown goes through. RestoreBounds is
+    ''' stored when the window is minimized or maximized, so the saved size is always the normal one.
     ''' </summary>
     Private Sub OnFormClose(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
         ' Don't actually close, that way we don't have to recreate from scratch.
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         ' Save the normal size/location info.
         If Me.WindowState = FormWindowState.Normal Then
             IgnitionControl.Properties.Settings.Default.LocationSettings = Me.Location

@@ -1106,14 +1106,15 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Closing a gauge or monitor window is cancelled and turned into unchecking its menu item.
-    ''' That hides the form through OnCheckedChanged, so each form object lives as long as this one.
-    ''' The names compared are the sub-forms' Name values.
+    ''' A user's closing of a gauge or monitor window is cancelled and turned into unchecking its
+    ''' menu item. That hides the form through OnCheckedChanged, so each form object lives as long as
+    ''' this one; a close for the program's exit or a shutdown goes through. The names compared are
+    ''' the sub-forms' Name values.
     ''' </summary>
     Private Sub OnSubFormClose(ByVal sender As Object, ByVal e As FormClosingEventArgs)
         Dim form As Form = DirectCast(sender, Form)
 
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         Select Case form.Name
             Case "FormMonitor"
                 curvesToolStripMenuItem.Checked = False

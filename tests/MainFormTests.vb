@@ -211,6 +211,10 @@ Public Class MainFormTests
             Assert.False(MenuItem(form, "Monitor", "RPM").Checked)
             Assert.False(form.formRPM.IsDisposed)
             Assert.Equal(form.formRPM.Size, IgnitionControl.Properties.Settings.Default.SizeRPM)
+            ' A close for the program's exit is not refused.
+            Dim exiting As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+            CallPrivate(form.formRPM, GetType(Form), "OnFormClosing", exiting)
+            Assert.False(exiting.Cancel)
 
             MenuItem(form, "Monitor", "Cascade").PerformClick()
             Pump(100)
