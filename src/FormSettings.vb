@@ -15,7 +15,7 @@ Public Partial Class FormSettings
     ''' timer tick after it has been used to enable or disable the controls, so the controls stay
     ''' enabled only while replies keep arriving between ticks.
     ''' </summary>
-    Private programMode_Renamed As Boolean
+    Private m_programMode As Boolean
     ''' <summary>
     ''' One-shot flag: when True the next LogStatus call writes nothing, and LogStatus clears it
     ''' again afterwards, so the timer's polling requests do not fill the log.
@@ -29,22 +29,22 @@ Public Partial Class FormSettings
     Private Delegate Sub AccessFormMarshalDelegate(ByVal action As String, ByVal textToAdd() As Byte, ByVal textColor As System.Drawing.Color)
 
 
-    Private userPort_Renamed As ComPorts
+    Private m_userPort As ComPorts
     ''' <summary>
     ''' Must be assigned before any Get, Set or mode request is sent; SendMessageToComPort sends
     ''' nothing while it is Nothing.
     ''' </summary>
     Public Property UserPort() As ComPorts
         Get
-            Return userPort_Renamed
+            Return m_userPort
         End Get
         Set(value As ComPorts)
-            userPort_Renamed = value
+            m_userPort = value
         End Set
     End Property
     Public ReadOnly Property ProgramMode() As Boolean
         Get
-            Return programMode_Renamed
+            Return m_programMode
         End Get
     End Property
 
@@ -98,7 +98,7 @@ Public Partial Class FormSettings
                             End If
                             ' Marks the device as answering in programming mode; the next timer
                             ' tick reads this to enable the controls.
-                            programMode_Renamed = True
+                            m_programMode = True
                             UpdateCdiSettings()
                         End If
                 End Select
@@ -333,22 +333,22 @@ Public Partial Class FormSettings
         ' Suppresses the log entry that SendMessageToComPort writes for this polling request.
         muted = True
         SendMessageToComPort("CDI", 0, False)
-        rbCdiMode.Enabled = programMode_Renamed
-        rbTciMode.Enabled = programMode_Renamed
+        rbCdiMode.Enabled = m_programMode
+        rbTciMode.Enabled = m_programMode
 
-        button_Dwelltime_Get.Enabled = programMode_Renamed
-        button_Dwelltime_Set.Enabled = programMode_Renamed
+        button_Dwelltime_Get.Enabled = m_programMode
+        button_Dwelltime_Set.Enabled = m_programMode
 
-        button_EasyStart_Get.Enabled = programMode_Renamed
-        button_EasyStart_Set.Enabled = programMode_Renamed
+        button_EasyStart_Get.Enabled = m_programMode
+        button_EasyStart_Set.Enabled = m_programMode
 
-        button_Pickup_Get.Enabled = programMode_Renamed
-        button_Pickup_Set.Enabled = programMode_Renamed
+        button_Pickup_Get.Enabled = m_programMode
+        button_Pickup_Set.Enabled = m_programMode
 
-        bGetAll.Enabled = programMode_Renamed
+        bGetAll.Enabled = m_programMode
 
-        lProgramModeWarning.Visible = Not programMode_Renamed
-        programMode_Renamed = False
+        lProgramModeWarning.Visible = Not m_programMode
+        m_programMode = False
     End Sub
     ''' <summary>
     ''' Replies and polling are only active while this window is the active window; the handler is
