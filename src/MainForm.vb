@@ -60,18 +60,18 @@ Public Class MainForm
   Private Delegate Sub AccessFormMarshalDelegate(ByVal action As String, ByVal textToAdd As Byte(), ByVal textColor As Color)
   Friend userPort As ComPorts
 
-  Private Shared m_transDefaultFormMainForm As MainForm
+  Private Shared m_defaultInstance As MainForm
 
   ''' <summary>
   ''' Lazily creates a form when none exists yet. The constructor also registers the first MainForm
   ''' it builds, so this returns that instance rather than a second one.
   ''' </summary>
-  Shared ReadOnly Property TransDefaultFormMainForm As MainForm
+  Shared ReadOnly Property DefaultInstance As MainForm
     Get
-      If m_transDefaultFormMainForm Is Nothing Then
-        m_transDefaultFormMainForm = New MainForm
+      If m_defaultInstance Is Nothing Then
+        m_defaultInstance = New MainForm
       End If
-      Return m_transDefaultFormMainForm
+      Return m_defaultInstance
     End Get
   End Property
 
@@ -100,8 +100,8 @@ Public Class MainForm
 
     ' This call is required by the designer.
     InitializeComponent()
-    If m_transDefaultFormMainForm Is Nothing Then
-      m_transDefaultFormMainForm = Me
+    If m_defaultInstance Is Nothing Then
+      m_defaultInstance = Me
     End If
     ' Add any initialization after the InitializeComponent() call.
     userPort = New ComPorts
