@@ -957,19 +957,19 @@ Public Class MainForm
 
         'Captures the Zedgraph control's context menu via the ContextMenuBuilder event. 
         'Finds a nearby point and offers to remove it
-        Dim grZgFormat As GraphPane
-        Dim ptZgFormat As Object
-        Dim ndxZgFormat As Integer
+        Dim nearestPane As GraphPane
+        Dim nearestObject As Object
+        Dim nearestIndex As Integer
     Dim gr As Graphics = sender.CreateGraphics()
 
         ' Hit-tests the pane objects at the mouse position. Only a result that is a CurveItem with
         ' a point index of zero or more leads to a removal offer.
-        If sender.MasterPane.FindNearestPaneObject(mousePt, gr, grZgFormat, ptZgFormat, ndxZgFormat) Then
-            selectedItem = TryCast(ptZgFormat, CurveItem)
+        If sender.MasterPane.FindNearestPaneObject(mousePt, gr, nearestPane, nearestObject, nearestIndex) Then
+            selectedItem = TryCast(nearestObject, CurveItem)
         If selectedItem IsNot Nothing Then
-        If (ndxZgFormat >= 0) Then
-                    selectedCurvePoint.X = CInt(Fix(selectedItem.Points(ndxZgFormat).X))
-                    selectedCurvePoint.Y = CInt(Fix(selectedItem.Points(ndxZgFormat).Y))
+        If (nearestIndex >= 0) Then
+                    selectedCurvePoint.X = CInt(Fix(selectedItem.Points(nearestIndex).X))
+                    selectedCurvePoint.Y = CInt(Fix(selectedItem.Points(nearestIndex).Y))
                             menuStrip.Items.Add(Common.localize("strRemoveThisPoint"), Nothing, AddressOf OnRemovePointClick)
                         End If
                     End If
