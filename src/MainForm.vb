@@ -607,21 +607,21 @@ Public Class MainForm
         buf(6) = &HAA
 
         Dim row As DataRow
-        Dim rpmx2 As Integer
+        Dim interval As Integer
         ' This local hides the field angle, which holds the live angle from the controller.
         Dim angle As Byte
 
         For Each row In rows
             ' The inverse of the download conversion. Laptime 3000 gives 1500, sent as bytes 05
             ' DC. Only the low 16 bits are sent.
-            rpmx2 = CInt(row("Laptime")) \ 2
+            interval = CInt(row("Laptime")) \ 2
             angle = Convert.ToByte(row("Angle"))
 
             ' Insert the interval into the packet buffer
-            If rpmx2 <> 0 AndAlso angle <> 0 Then
+            If interval <> 0 AndAlso angle <> 0 Then
                 buf(1) = &H1      ' Data Packet
-                buf(2) = CByte((rpmx2 >> 8) And &HFF)
-                buf(3) = CByte(rpmx2 And &HFF)
+                buf(2) = CByte((interval >> 8) And &HFF)
+                buf(3) = CByte(interval And &HFF)
                 buf(4) = angle
                 buf(5) = Common.calc_crc(buf, 0, 5)
                 ' Rows are written synchronously with a 5 ms pause between them. Only writes that
