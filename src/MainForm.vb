@@ -573,7 +573,7 @@ Public Class MainForm
         buf(3) = &HFF  'Any value
         buf(4) = &HFF  'Any value
         buf(5) = Common.calc_crc(buf, 0, 5)
-        buf(6) = &HAAS
+        buf(6) = &HAA
 
         userPort.WriteToComPortDelegate1.BeginInvoke(buf, New AsyncCallback(AddressOf userPort.WriteCompleted), DateTime.Now.ToString())
 
