@@ -202,9 +202,9 @@ Public Class MainForm
     ''' </summary>
     Private Sub AccessFormMarshal(ByVal action As String, ByVal textToDisplay As Byte(), ByVal textColor As Color)
         Dim argsArray() As Object
-        Dim delegateType As AccessFormMarshalDelegate = New AccessFormMarshalDelegate(AddressOf AccessForm)
+        Dim myDelegate As AccessFormMarshalDelegate = New AccessFormMarshalDelegate(AddressOf AccessForm)
         argsArray = New Object() {action, textToDisplay, textColor}
-        Me.BeginInvoke(delegateType, argsArray)
+        Me.BeginInvoke(myDelegate, argsArray)
   End Sub
 
   Private Sub DisplayException(ByVal moduleName As String, _
