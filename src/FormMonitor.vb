@@ -202,14 +202,14 @@ Partial Public Class FormMonitor
         myPane.Y2Axis.MajorTic.IsOpposite = False
         myPane.Y2Axis.MinorTic.IsOpposite = False
 
-        Dim list As LineItem
-        Dim list2 As LineItem
+        Dim rpmCurve As LineItem
+        Dim angleCurve As LineItem
 
         ' Each curve keeps at most 600 points and drops the oldest when full. At ten updates per
         ' second that is exactly the 60 second window; faster updates lose points before they
         ' reach the left edge.
-        Dim list2value As New RollingPointPairList(600)
-        Dim list4value As RollingPointPairList
+        Dim rpmPoints As New RollingPointPairList(600)
+        Dim anglePoints As RollingPointPairList
 
         ' Generate a dark blue RPM curve
         Dim myCurveName As String = Common.localize("strRPM")
@@ -219,24 +219,24 @@ Partial Public Class FormMonitor
         End If
         ' The order of AddCurve calls sets the CurveList index: RPM is index 0 and Angle is index
         ' 1. UpdateMonitorGraph and OnResetClick both depend on these indices.
-        list = myPane.AddCurve(myCurveName, list2value, Color.DarkBlue, SymbolType.None)
-        list.Symbol.Fill = New Fill(Color.White)
+        rpmCurve = myPane.AddCurve(myCurveName, rpmPoints, Color.DarkBlue, SymbolType.None)
+        rpmCurve.Symbol.Fill = New Fill(Color.White)
 
-        list.Line.Width = 2.0F
+        rpmCurve.Line.Width = 2.0F
 
-        list4value = New RollingPointPairList(600)
+        anglePoints = New RollingPointPairList(600)
 
         ' Generate a dark red Angle curve on the Y2 axis
         Dim myCurveName2 As String = Common.localize("strAngle")
         If myCurveName2 Is Nothing Then
             myCurveName2 = "Angle"
         End If
-        list2 = myPane.AddCurve(myCurveName2, list4value, Color.DarkRed, SymbolType.None)
-        list2.Symbol.Fill = New Fill(Color.White)
-        list2.Line.Width = 2.0F
+        angleCurve = myPane.AddCurve(myCurveName2, anglePoints, Color.DarkRed, SymbolType.None)
+        angleCurve.Symbol.Fill = New Fill(Color.White)
+        angleCurve.Line.Width = 2.0F
         ' Plotting against Y2 gives the angle its own scale, so values in degrees stay readable
         ' beside RPM values in the thousands.
-        list2.IsY2Axis = True
+        angleCurve.IsY2Axis = True
 
         ' Show the plot
         zgc.Invalidate()
@@ -266,18 +266,18 @@ Partial Public Class FormMonitor
 
             ' TryCast yields Nothing if the curve is not a LineItem, and that curve is then
             ' skipped for this update.
-            Dim list As LineItem = TryCast(myPane.CurveList(0), LineItem)
+            Dim rpmCurve As LineItem = TryCast(myPane.CurveList(0), LineItem)
 
-            If list IsNot Nothing Then
-                Dim points = TryCast(list.Points, RollingPointPairList)
-                points.Add(CType(x, Double), value1)
+            If rpmCurve IsNot Nothing Then
+                Dim rpmPoints = TryCast(rpmCurve.Points, RollingPointPairList)
+                rpmPoints.Add(CType(x, Double), value1)
             End If
 
-            Dim list2 As LineItem = TryCast(myPane.CurveList(1), LineItem)
+            Dim angleCurve As LineItem = TryCast(myPane.CurveList(1), LineItem)
 
-            If list2 IsNot Nothing Then
-                Dim points2 = TryCast(list2.Points, RollingPointPairList)
-                points2.Add(CType(x, Double), value2)
+            If angleCurve IsNot Nothing Then
+                Dim anglePoints = TryCast(angleCurve.Points, RollingPointPairList)
+                anglePoints.Add(CType(x, Double), value2)
             End If
             ' The axes are switched on here rather than in InitMonitorGraph, so they appear only
             ' once there is data.
