@@ -171,7 +171,7 @@ Partial Public Class IgnitionDial
         Dim numberFont As Font = New Font(Me.Font.FontFamily, Max(1, Me.Width \ 35))
         ' A radius of 0.44 * Width places the numbers just outside the dial radius of 0.375 *
         ' Width.
-        Dim DiameterContext As Single = 0.44F * Me.Width
+        Dim numberRadius As Single = 0.44F * Me.Width
         Dim x As Double, y As Double
         Dim angle As Double
 
@@ -197,8 +197,8 @@ Partial Public Class IgnitionDial
             Dim txt As String = Convert.ToString(i)
             Dim textSize As SizeF = g.MeasureString(txt, numberFont)
             ' Subtracting half the text size centres each number on its point.
-            x = DiameterContext * Cos(angle) - (textSize.Width / 2)
-            y = DiameterContext * Sin(angle) - (textSize.Height / 2)
+            x = numberRadius * Cos(angle) - (textSize.Width / 2)
+            y = numberRadius * Sin(angle) - (textSize.Height / 2)
 
             g.DrawString(txt, numberFont, Brushes.DarkGray, CSng(x) + 1, CSng(y) + 1)
             g.DrawString(txt, numberFont, Brushes.Gray, CSng(x), CSng(y))

@@ -98,7 +98,7 @@ Partial Public Class SpeedDial
     ''' </summary>
     Private Sub DrawNumbers(ByVal g As Graphics)
         Dim numberFont As Font = New Font(Me.Font.FontFamily, Max(1, Me.Width \ 35))
-        Dim DiameterContext As Single = 0.44F * Me.Width
+        Dim numberRadius As Single = 0.44F * Me.Width
         Dim angle As Double
 
         g.ResetTransform()
@@ -109,8 +109,8 @@ Partial Public Class SpeedDial
             angle = SpeedToRotation(i) * PI / 180
             Dim txt As String = Convert.ToString(i \ 1000)
             Dim textSize As SizeF = g.MeasureString(txt, numberFont)
-            Dim x As Single = CSng(-DiameterContext * Sin(angle) - textSize.Width / 2)
-            Dim y As Single = CSng(DiameterContext * Cos(angle) - textSize.Height / 2)
+            Dim x As Single = CSng(-numberRadius * Sin(angle) - textSize.Width / 2)
+            Dim y As Single = CSng(numberRadius * Cos(angle) - textSize.Height / 2)
 
             g.DrawString(txt, numberFont, Brushes.DarkGray, x + 1, y + 1)
             g.DrawString(txt, numberFont, Brushes.Black, x, y)
