@@ -58,17 +58,17 @@ Public Partial Class FormSettings
         Select Case action
             Case "ProcessData"
                 Select Case formText(0)
-                    Case 33     '0x21
+                    Case &H21
                         If formText(1) = 0 Then
                             udPickup.Value = formText(2)
                             myOwner.Pickup = Decimal.ToInt32(udPickup.Value)
                         End If
-                    Case 34     '0x22
+                    Case &H22
                         If formText(1) = 0 Then
                             udEasyStart.Value = formText(2)
                             myOwner.EasyStartAngle = Decimal.ToInt32(udEasyStart.Value)
                         End If
-                    Case 35     '0x23
+                    Case &H23
                         If formText(1) = 0 Then
                             If rbCdiMode.Checked Then
                                 If formText(2) <= 255 Then
@@ -87,7 +87,7 @@ Public Partial Class FormSettings
                                 End If
                             End If
                         End If
-                    Case 36     '0x24
+                    Case &H24
                         If formText(1) = 0 Then
                             ' A third byte of 0 selects CDI mode, any other TCI mode; the dwell
                             ' ranges are then reapplied for whichever mode button is checked.
