@@ -1,5 +1,6 @@
 ''' <summary>
-''' The jobs that talk to the stand-in controller over /dev/ttyUSB0, as the program joins them.
+''' What the program does with the stand-in controller over /dev/ttyUSB0: port choice, download,
+''' upload, live data and settings.
 ''' </summary>
 Public Class ControllerTests
     Implements IDisposable

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports ZedGraph
 
 ''' <summary>
-''' The jobs of the main window that need no controller: start, table, curve, files, monitor
+''' What the main window does without a controller: start, table, curve, files, monitor
 ''' windows, status messages and exit.
 ''' </summary>
 Public Class MainFormTests
