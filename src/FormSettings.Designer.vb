@@ -219,14 +219,14 @@ Partial Class FormSettings
         Me.rbTciMode.Name = "rbTciMode"
         Me.rbTciMode.TabStop = True
         Me.rbTciMode.UseVisualStyleBackColor = True
-        AddHandler Me.rbTciMode.Click, AddressOf Me.OnCDiTciCheckedChanged
+        AddHandler Me.rbTciMode.Click, AddressOf Me.OnCdiTciClick
         '
         'rbCdiMode
         '
         resources.ApplyResources(Me.rbCdiMode, "rbCdiMode")
         Me.rbCdiMode.Name = "rbCdiMode"
         Me.rbCdiMode.UseVisualStyleBackColor = True
-        AddHandler Me.rbCdiMode.Click, AddressOf Me.OnCDiTciCheckedChanged
+        AddHandler Me.rbCdiMode.Click, AddressOf Me.OnCdiTciClick
         '
         'tbDwelltime
         '

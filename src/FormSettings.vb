@@ -418,11 +418,11 @@ Public Partial Class FormSettings
         End If
     End Sub
     ''' <summary>
-    ''' Wired to Click rather than CheckedChanged; sends a mode write of 0 for CDI and 255 for TCI.
-    ''' The dwell ranges are not changed here; they follow once a mode reply is handled in
-    ''' AccessForm.
+    ''' Handles a click on either mode button, so a mode set from a reply sends nothing; sends a
+    ''' mode write of 0 for CDI and 255 for TCI. The dwell ranges are not changed here; they
+    ''' follow once a mode reply is handled in AccessForm.
     ''' </summary>
-    Private Sub OnCDiTciCheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OnCdiTciClick(sender As Object, e As EventArgs)
         If rbCdiMode.Checked Then
             SendMessageToComPort("CDI", 0, True)
         Else
