@@ -921,13 +921,20 @@ Public Class MainForm
     ''' Escape in the grid on an inserted row that is not committed, refused or not, drops the row,
     ''' as the grid does for its own new row. Mono's grid leaves it, and after it cancels a cell edit
     ''' its keys go nowhere, so the form takes the key before the grid does.
+    ''' Enter or Tab on a refused value of that row is taken as well: Mono's grid would commit the row
+    ''' with that cell empty. CommitEdit runs the same check without committing the row.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
         Dim advance As BindingManagerBase = BindingContext(dsIgnition, "Advance")
-        If keyData = Keys.Escape AndAlso dgAdvanceTable.ContainsFocus AndAlso advance.Count > 0 AndAlso DirectCast(advance.Current, DataRowView).IsNew Then
-            dgAdvanceTable.CancelEdit()
-            advance.CancelCurrentEdit()
-            Return True
+        If dgAdvanceTable.ContainsFocus AndAlso advance.Count > 0 AndAlso DirectCast(advance.Current, DataRowView).IsNew Then
+            If keyData = Keys.Escape Then
+                dgAdvanceTable.CancelEdit()
+                advance.CancelCurrentEdit()
+                Return True
+            End If
+            If (keyData And Keys.KeyCode) = Keys.Enter OrElse (keyData And Keys.KeyCode) = Keys.Tab Then
+                If dgAdvanceTable.IsCurrentCellInEditMode AndAlso Not dgAdvanceTable.CommitEdit(DataGridViewDataErrorContexts.Commit) Then Return True
+            End If
         End If
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function

@@ -132,7 +132,28 @@ Public Class MainFormTests
             Next
             Assert.Equal(10, CInt(Table(form).Rows(0)("Angle")))
 
-            For rpm As Integer = 1 To 30
+            ' In an inserted row, Enter on a refused value keeps the row in edit and out of the table.
+            Dim pressKey As Action(Of Keys) = Sub(key) grid.EditingControl.PreProcessMessage(Message.Create(grid.EditingControl.Handle, &H100, New IntPtr(key), IntPtr.Zero))
+            grid.ContextMenuStrip.Items("insertToolStripMenuItem").PerformClick()
+            grid.EditingControl.Text = "abc"
+            pressKey(Keys.Enter)
+            Assert.True(grid.IsCurrentCellInEditMode)
+            grid.EditingControl.Text = "5000"
+            pressKey(Keys.Tab)
+            grid.CurrentCell = grid.CurrentRow.Cells(2)
+            grid.BeginEdit(False)
+            grid.EditingControl.Text = "0"
+            pressKey(Keys.Enter)
+            Assert.True(grid.IsCurrentCellInEditMode)
+            Assert.Equal(2, Table(form).Rows.Count)
+            grid.EditingControl.Text = "20"
+            pressKey(Keys.Enter)
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            Pump(100)
+            Assert.Equal({2000, 5000, 6000}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells(0).Value)).ToArray())
+            Assert.Equal(20, CInt(Table(form).Select("RPM=5000")(0)("Angle")))
+
+            For rpm As Integer = 1 To 29
                 Table(form).Rows.Add(10000 + rpm * 100, 60000000 \ (10000 + rpm * 100), rpm)
             Next
             Assert.ThrowsAny(Of Exception)(Sub() Table(form).Rows.Add(9999, 6000, 9))
