@@ -867,10 +867,14 @@ Public Class MainForm
         If System.IO.File.Exists(fileName) Then
             ' The old rows are cleared before reading, so the file replaces the table rather than
             ' merging into it. Because the table handlers are attached by now, the row limit
-            ' applies to this load.
+            ' applies to this load: the table keeps the rows read before it and shows "Table full".
             dsIgnition.Tables("Advance").Clear()
-            dsIgnition.Tables("Advance").ReadXml(fileName)
-            LogStatus(Common.localize("strTableLoaded"), Color.Black)
+            Try
+                dsIgnition.Tables("Advance").ReadXml(fileName)
+                LogStatus(Common.localize("strTableLoaded"), Color.Black)
+            Catch exceptionObject As Exception
+                Common.log(exceptionObject.Message)
+            End Try
             DrawCurve(zgCurve)
         End If
     End Sub

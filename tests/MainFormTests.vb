@@ -197,6 +197,15 @@ Public Class MainFormTests
             RaiseFileOk(form, "ofDialogTable", file)
             Assert.Equal({2000, 6000}, Table(form).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("RPM"))).OrderBy(Function(r) r).ToArray())
             Assert.Equal(2, CurvePoints(form).Count)
+
+            ' A file over the 32-row limit loads its first 32 rows and says that the table is full.
+            IO.File.WriteAllText(file, "<AdvanceTable>" & String.Concat(Enumerable.Range(0, 33).Select(Function(i) _
+                "<Advance><RPM>" & (1000 + i * 300) & "</RPM><Laptime>" & (60000000 \ (1000 + i * 300)) & "</Laptime><Angle>10</Angle></Advance>")) & "</AdvanceTable>")
+            RaiseFileOk(form, "ofDialogTable", file)
+            Assert.Equal(32, Table(form).Rows.Count)
+            Assert.Equal(32, CurvePoints(form).Count)
+            Assert.Equal("Table full", StatusLabel(form, "logToolStripStatusLabel").Text)
+            Assert.Equal(Color.Red, StatusLabel(form, "logToolStripStatusLabel").ForeColor)
         Finally
             form.Close()
         End Try
