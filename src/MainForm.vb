@@ -615,7 +615,13 @@ Public Class MainForm
             ' The inverse of the download conversion. Laptime 3000 gives 1500, sent as bytes 05
             ' DC. Only the low 16 bits are sent.
             interval = CInt(row("Laptime")) \ 2
-            angle = Convert.ToByte(row("Angle"))
+            ' A row whose angle cannot be sent as a byte (none, or over 255) is skipped like an
+            ' angle of 0.
+            Try
+                angle = Convert.ToByte(row("Angle"))
+            Catch
+                Continue For
+            End Try
 
             ' Insert the interval into the packet buffer
             If interval <> 0 AndAlso angle <> 0 Then

@@ -92,9 +92,11 @@ Public Class ControllerTests
         MenuItem(form, "Curve", "Clear").PerformClick()
         Table(form).Rows.Add(2000, 30000, 10)
         Table(form).Rows.Add(5000, 12000, 0)
+        ' An inserted row may be left with no angle; the rows after it still go out.
+        Table(form).Rows.Add(3000, 20000, DBNull.Value)
         MenuItem(form, "Curve", "Upload").PerformClick()
         Dim label As ToolStripItem = StatusLabel(form, "logToolStripStatusLabel")
-        Assert.Equal("Not all rows were sent. Sent:  1 / 2", label.Text)
+        Assert.Equal("Not all rows were sent. Sent:  1 / 3", label.Text)
         Assert.Equal(Color.Red, label.ForeColor)
 
         MenuItem(form, "Curve", "Download").PerformClick()
