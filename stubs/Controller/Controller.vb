@@ -123,9 +123,9 @@ Module Program
                 text &= String.Format(" table row {0}: interval {1} ({2} rpm), {3} deg, no reply",
                                       uploaded.Count, row(0), RowRpm(row), row(1))
             Case &H2
-                If request(2) = uploaded.Count Then
+                If request(2) <= uploaded.Count Then
                     SyncLock tableLock
-                        table = New List(Of Integer())(uploaded)
+                        table = uploaded.GetRange(uploaded.Count - request(2), request(2))
                     End SyncLock
                     text &= String.Format(" table end, {0} rows: table replaced, no reply", request(2))
                 Else
